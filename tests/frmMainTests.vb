@@ -28,23 +28,28 @@ Public Class frmMainTests
         Feed.Start()
         Dim main = MyProject.Forms.frmMain
         main.Show()
-        main.mnuStartLogging.PerformClick()
-        Assert.False(main.mnuStartLogging.Enabled)
-        Assert.True(main.mnuStopLogging.Enabled)
+        ' The window and the port are freed even when an assertion fails, so the next test
+        ' starts from a new window.
+        Try
+            main.mnuStartLogging.PerformClick()
+            Assert.False(main.mnuStartLogging.Enabled)
+            Assert.True(main.mnuStopLogging.Enabled)
 
-        Using client = Feed.AcceptTcpClient()
-            Dim lines = Text.Encoding.ASCII.GetBytes("MSG,3,1,1,4CA2D6" & vbCrLf & "MSG,1,1,1,484506" & vbCrLf)
-            client.GetStream().Write(lines, 0, lines.Length)
-            WaitFor(Function() main.lstLog.Items.Count >= 2)
-            Assert.Equal({"MSG,3,1,1,4CA2D6", "MSG,1,1,1,484506"}, main.lstLog.Items.Cast(Of String).Take(2).Select(Function(line) line.TrimEnd(vbCr)))
+            Using client = Feed.AcceptTcpClient()
+                Dim lines = Text.Encoding.ASCII.GetBytes("MSG,3,1,1,4CA2D6" & vbCrLf & "MSG,1,1,1,484506" & vbCrLf)
+                client.GetStream().Write(lines, 0, lines.Length)
+                WaitFor(Function() main.lstLog.Items.Count >= 2)
+                Assert.Equal({"MSG,3,1,1,4CA2D6", "MSG,1,1,1,484506"}, main.lstLog.Items.Cast(Of String).Take(2).Select(Function(line) line.TrimEnd(vbCr)))
 
-            main.mnuStopLogging.PerformClick()
-            WaitFor(Function() main.mnuStartLogging.Enabled)
-            Assert.True(main.mnuStartLogging.Enabled)
-            Assert.False(main.mnuStopLogging.Enabled)
-        End Using
-        Feed.Stop()
-        main.Close()
+                main.mnuStopLogging.PerformClick()
+                WaitFor(Function() main.mnuStartLogging.Enabled)
+                Assert.True(main.mnuStartLogging.Enabled)
+                Assert.False(main.mnuStopLogging.Enabled)
+            End Using
+        Finally
+            Feed.Stop()
+            main.Close()
+        End Try
     End Sub
 
     <Fact>
@@ -62,12 +67,13 @@ Public Class frmMainTests
     <Fact>
     Public Sub AnErrorIsAppendedWithATimeStampToTheErrorLog()
         Dim errorLog = MySettings.Default.errorlog
+        Dim host = MySettings.Default.tcphost
         File.WriteAllText(errorLog, "earlier error" & vbCrLf)
         MySettings.Default("tcphost") = "no address"
         Try
             Call New cPortListener().startListening("no address", MySettings.Default.tcpport)
         Finally
-            MySettings.Default("tcphost") = "127.0.0.1"
+            MySettings.Default("tcphost") = host
         End Try
 
         Dim lines = File.ReadAllLines(errorLog)
