@@ -3,7 +3,7 @@ Public Class Form1
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim fd As OpenFileDialog = New OpenFileDialog
         Dim strFileName As String
-        fd.ShowDialog()
+        If fd.ShowDialog() <> DialogResult.OK Then Exit Sub
         strFileName = fd.FileName
         TextBox1.Text = strFileName
 
@@ -12,7 +12,7 @@ Public Class Form1
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Dim fd As OpenFileDialog = New OpenFileDialog
         Dim fbd As FolderBrowserDialog = New FolderBrowserDialog
-        fbd.ShowDialog()
+        If fbd.ShowDialog() <> DialogResult.OK Then Exit Sub
         TextBox2.Text = fbd.SelectedPath
     End Sub
 
@@ -81,8 +81,8 @@ Public Class Form1
                 modes = String.Format(myreader(0))
                 jaar = Format(myreader(1), "yyyy-MM-dd")
                 tijd = Format(myreader(1), "HH:mm:ss")
-                callsign = String.Format(myreader(2))
-                ' An empty callsign is written as "---" so that column is never blank.
+                callsign = myreader(2).ToString()
+                ' An empty or missing (null) callsign is written as "---" so that column is never blank.
                 If Len(callsign) = 0 Then callsign = "---"
                 If RadioButton1.Checked = True Then
                     i = "INSERT IGNORE INTO liveidoffline VALUES ('" & SqlText(modes) & "','" & jaar & "','" & tijd & "','" & SqlText(callsign) & "','" & SqlText(locn) & "');"
@@ -116,12 +116,16 @@ Public Class Form1
                 End If
             Loop
 
+            myreader.Close()
             cmdDB.Dispose()
             MyConnection.Close()
             Me.Cursor = Cursors.Arrow
             TextBox3.Text = recno & " records are exported"
 
         Else
+            myreader.Close()
+            cmdDB.Dispose()
+            MyConnection.Close()
             MsgBox("No records are exported")
             TextBox3.Text = "No records are exported"
         End If

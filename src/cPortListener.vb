@@ -11,6 +11,9 @@ Public Class cPortListener
     ''' first 512.
     ''' </summary>
     Private receivebuffer(512) As Byte
+    ' The unfinished last line of the previous read, and the bytes of a character that a read cut.
+    Private m_rest As String = ""
+    Private m_decoder As System.Text.Decoder = System.Text.Encoding.UTF8.GetDecoder()
 
     Public Delegate Sub EventHandlerDefaultMessage(ByVal sender As Object, ByVal e As EventArgs)
     Public Delegate Sub EventHandlerMessage(ByVal sender As Object, ByVal e As SocketEventArgs)
@@ -48,12 +51,13 @@ Public Class cPortListener
 
     ''' <summary>
     ''' The connect runs asynchronously, and OnConnected runs on a pool thread when the attempt
-    ''' completes. Setup errors are logged, not raised.
+    ''' completes. Setup errors are logged, not raised; a failed connect is logged and raises
+    ''' evtDisconnected.
     ''' </summary>
     Public Sub startListening(ByVal host As String, ByVal port As Integer)
         Try
             m_socClient = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
-            Dim ipAddr As IPAddress = IPAddress.Parse(My.Settings.tcphost)
+            Dim ipAddr As IPAddress = IPAddress.Parse(host)
             Dim remoteEP As New IPEndPoint(ipAddr.Address, port)
             m_socClient.BeginConnect(remoteEP, New AsyncCallback(AddressOf OnConnected), Nothing)
         Catch ex As Exception
@@ -68,11 +72,14 @@ Public Class cPortListener
     ''' </summary>
     Public Sub OnConnected(ByVal p As IAsyncResult)
         Try
+            m_socClient.EndConnect(p)
             m_socClient.BeginReceive(receivebuffer, 0, 512, SocketFlags.None, New AsyncCallback(AddressOf OnDataReceived), m_socClient)
             Dim eventargs As New System.EventArgs
             RaiseEvent evtConnected(Me, eventargs)
 
         Catch ex As Exception
+            cStaticFunctions.log("ERROR in PortListener: " & ex.Message)
+            closeconnections()
         End Try
     End Sub
 
@@ -101,6 +108,14 @@ Public Class cPortListener
         End Try
 
         Try
+            ' A last line that did not end with LF is raised before the disconnect.
+            If m_rest <> "" Then RaiseEvent evtDataArrived(Me, New SocketEventArgs With {.msg = Trim(m_rest)})
+        Catch ex As Exception
+        End Try
+        m_rest = ""
+        m_decoder.Reset()
+
+        Try
             Dim eventargs As New System.EventArgs
             RaiseEvent evtDisconnected(Me, eventargs)
         Catch ex As Exception
@@ -122,30 +137,32 @@ Public Class cPortListener
                     closeconnections()
                     Exit Sub
                 End If
-                Dim receiveString As String = System.Text.Encoding.UTF8.GetString(receivebuffer, 0, receivebuffer.Length)
+                Dim chars(512) As Char
+                Dim receiveString As String = New String(chars, 0, m_decoder.GetChars(receivebuffer, 0, byteCount, chars, 0))
                 System.Array.Clear(receivebuffer, 0, 512)
-                Try
-                    ' The next receive is started before this batch is raised, so a slow handler
-                    ' does not hold up reading.
-                    Dim m As IAsyncResult = m_socClient.BeginReceive(receivebuffer, 0, 512, SocketFlags.None, New AsyncCallback(AddressOf OnDataReceived), m_socClient)
-                Catch ex As Exception
-                    closeconnections()
-                End Try
                 ' One instance is reused for every line, so handlers must copy msg rather than
                 ' keep the object.
                 Dim eventargs As New SocketEventArgs
                 Try
-                    ' Keeps the first byteCount characters. For example, 20 ASCII bytes keep 20
-                    ' characters and drop the zeros left by the clear.
-                    receiveString = Trim(Mid(receiveString, 1, byteCount))
-                    ' Splits on LF only, so a CR stays in the line. A trailing LF yields a final
-                    ' empty line that is still raised.
+                    ' The unfinished line of the previous read goes first.
+                    receiveString = m_rest & receiveString
+                    ' Splits on LF only, so a CR stays in the line. The text after the last LF is
+                    ' an unfinished line: it is kept and joined to the next read.
                     Dim arrRec As String() = receiveString.Split(vbLf)
+                    m_rest = arrRec(arrRec.Length - 1)
+                    ReDim Preserve arrRec(arrRec.Length - 2)
                     For Each rec As String In arrRec
-                        eventargs.msg = rec
+                        eventargs.msg = Trim(rec)
                         RaiseEvent evtDataArrived(Me, eventargs)
                     Next
                 Catch ex As Exception
+                End Try
+                Try
+                    ' The next receive is started only after this batch is raised, so batches are
+                    ' raised one at a time and in order.
+                    Dim m As IAsyncResult = m_socClient.BeginReceive(receivebuffer, 0, 512, SocketFlags.None, New AsyncCallback(AddressOf OnDataReceived), m_socClient)
+                Catch ex As Exception
+                    closeconnections()
                 End Try
             End If
         Catch ex As Exception

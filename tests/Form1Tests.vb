@@ -68,13 +68,15 @@ Public Class Form1Tests
     Public Sub ExportAllWritesEveryFlightToTheFileOfItsYear()
         Dim window = Export(MakeDatabase({"4CA2D6", "2023-05-01 10:11:12", "RYR12AB"},
                                          {"484506", "2024-03-05 08:00:00", ""},
-                                         {"484506", "2024-12-31 23:59:00", "O'K\X"}))
+                                         {"484506", "2024-12-31 23:59:00", "O'K\X"},
+                                         {"484506", "2024-12-31 23:59:59", Nothing}))
         window.Button3.PerformClick()
 
-        Assert.Equal("3 records are exported", window.TextBox3.Text)
+        Assert.Equal("4 records are exported", window.TextBox3.Text)
         Assert.Equal({"INSERT IGNORE INTO liveidoffline VALUES ('4CA2D6','2023-05-01','10:11:12','RYR12AB','Anonymous');"}, Log("2023"))
         Assert.Equal({"INSERT IGNORE INTO liveidoffline VALUES ('484506','2024-03-05','08:00:00','---','Anonymous');",
-                      "INSERT IGNORE INTO liveidoffline VALUES ('484506','2024-12-31','23:59:00','O''K\\X','Anonymous');"}, Log("2024"))
+                      "INSERT IGNORE INTO liveidoffline VALUES ('484506','2024-12-31','23:59:00','O''K\\X','Anonymous');",
+                      "INSERT IGNORE INTO liveidoffline VALUES ('484506','2024-12-31','23:59:59','---','Anonymous');"}, Log("2024"))
     End Sub
 
     <Fact>

@@ -10,6 +10,11 @@ Public Class frmMainTests
 
     Private ReadOnly Feed As New TcpListener(IPAddress.Parse(MySettings.Default.tcphost), MySettings.Default.tcpport)
 
+    Private Sub Send(client As TcpClient, data As String)
+        Dim bytes = Text.Encoding.UTF8.GetBytes(data)
+        client.GetStream().Write(bytes, 0, bytes.Length)
+    End Sub
+
     <Fact>
     Public Sub TheMainWindowOpensTheExportWindow()
         Dim main = MyProject.Forms.frmMain
@@ -36,10 +41,12 @@ Public Class frmMainTests
             Assert.True(main.mnuStopLogging.Enabled)
 
             Using client = Feed.AcceptTcpClient()
-                Dim lines = Text.Encoding.ASCII.GetBytes("MSG,3,1,1,4CA2D6" & vbCrLf & "MSG,1,1,1,484506" & vbCrLf)
-                client.GetStream().Write(lines, 0, lines.Length)
+                ' The second line arrives in two reads.
+                Send(client, "MSG,3,1,1,4CA2D6" & vbCrLf & "MSG,1,1")
+                WaitFor(Function() main.lstLog.Items.Count >= 1)
+                Send(client, ",1,484506" & vbCrLf)
                 WaitFor(Function() main.lstLog.Items.Count >= 2)
-                Assert.Equal({"MSG,3,1,1,4CA2D6", "MSG,1,1,1,484506"}, main.lstLog.Items.Cast(Of String).Take(2).Select(Function(line) line.TrimEnd(vbCr)))
+                Assert.Equal({"MSG,3,1,1,4CA2D6", "MSG,1,1,1,484506"}, main.lstLog.Items.Cast(Of String).Select(Function(line) line.TrimEnd(vbCr)))
 
                 main.mnuStopLogging.PerformClick()
                 WaitFor(Function() main.mnuStartLogging.Enabled)
@@ -53,33 +60,47 @@ Public Class frmMainTests
     End Sub
 
     <Fact>
-    Public Sub TheFeedClosingTheConnectionRaisesDisconnected()
+    Public Sub TheFeedClosingTheConnectionRaisesTheLinesInOrderThenDisconnected()
         Feed.Start()
         Dim listener As New cPortListener
+        Dim lines As New List(Of String)
         Dim disconnected As New Threading.ManualResetEventSlim
+        ' The handler of the first line is slow, so the rest arrives while it runs.
+        AddHandler listener.evtDataArrived, Sub(sender, e)
+                                                If e.msg = "first" Then Threading.Thread.Sleep(1500)
+                                                lines.Add(e.msg)
+                                            End Sub
         AddHandler listener.evtDisconnected, Sub() disconnected.Set()
         listener.startListening(MySettings.Default.tcphost, MySettings.Default.tcpport)
-        Feed.AcceptTcpClient().Close()
-        Assert.True(disconnected.Wait(10000))
+        Using client = Feed.AcceptTcpClient()
+            Send(client, "first" & vbLf)
+            Threading.Thread.Sleep(100)
+            Send(client, "second" & vbLf & "last")
+        End Using
         Feed.Stop()
+        Assert.True(disconnected.Wait(10000))
+        Assert.Equal({"first", "second", "last"}, lines)
     End Sub
 
     <Fact>
-    Public Sub AnErrorIsAppendedWithATimeStampToTheErrorLog()
+    Public Sub ErrorsAreAppendedWithATimeStampToTheErrorLog()
         Dim errorLog = MySettings.Default.errorlog
-        Dim host = MySettings.Default.tcphost
         File.WriteAllText(errorLog, "earlier error" & vbCrLf)
-        MySettings.Default("tcphost") = "no address"
-        Try
-            Call New cPortListener().startListening("no address", MySettings.Default.tcpport)
-        Finally
-            MySettings.Default("tcphost") = host
-        End Try
+        Dim listener As New cPortListener
+        Dim disconnected As New Threading.ManualResetEventSlim
+        AddHandler listener.evtDisconnected, Sub() disconnected.Set()
+        listener.startListening("no address", MySettings.Default.tcpport)
+        ' Nothing listens on the feed's port, so this connect is refused.
+        listener.startListening(MySettings.Default.tcphost, MySettings.Default.tcpport)
+        Assert.True(disconnected.Wait(10000))
 
         Dim lines = File.ReadAllLines(errorLog)
+        Assert.Equal(3, lines.Length)
         Assert.Equal("earlier error", lines(0))
-        Dim stamp = lines(1).Substring(0, lines(1).IndexOf(": ERROR in PortListener: "))
-        Assert.InRange(Date.Parse(stamp), Date.Now.AddMinutes(-1), Date.Now)
+        For Each line In lines.Skip(1)
+            Dim stamp = line.Substring(0, line.IndexOf(": ERROR in PortListener: "))
+            Assert.InRange(Date.Parse(stamp), Date.Now.AddMinutes(-1), Date.Now)
+        Next
     End Sub
 
 End Class
