@@ -116,19 +116,16 @@ Public Class Form1
                 End If
             Loop
 
-            myreader.Close()
-            cmdDB.Dispose()
-            MyConnection.Close()
             Me.Cursor = Cursors.Arrow
             TextBox3.Text = recno & " records are exported"
 
         Else
-            myreader.Close()
-            cmdDB.Dispose()
-            MyConnection.Close()
             MsgBox("No records are exported")
             TextBox3.Text = "No records are exported"
         End If
+        myreader.Close()
+        cmdDB.Dispose()
+        MyConnection.Close()
         MsgBox("Mail your log files to logs@mail.example." _
               & vbNewLine & "Check the size of the files, " _
               & "maybe you have to zip them", MsgBoxStyle.Exclamation)
