@@ -1,4 +1,3 @@
-Imports LMMS202502.SocketEventArgs
 Imports System.Net
 Imports System.Net.Sockets
 Imports System.Threading
@@ -58,7 +57,7 @@ Public Class cPortListener
         Try
             m_socClient = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
             Dim ipAddr As IPAddress = IPAddress.Parse(host)
-            Dim remoteEP As New IPEndPoint(ipAddr.Address, port)
+            Dim remoteEP As New IPEndPoint(ipAddr, port)
             m_socClient.BeginConnect(remoteEP, New AsyncCallback(AddressOf OnConnected), Nothing)
         Catch ex As Exception
             cStaticFunctions.log("ERROR in PortListener: " & ex.Message)
@@ -160,7 +159,7 @@ Public Class cPortListener
                 Try
                     ' The next receive is started only after this batch is raised, so batches are
                     ' raised one at a time and in order.
-                    Dim m As IAsyncResult = m_socClient.BeginReceive(receivebuffer, 0, 512, SocketFlags.None, New AsyncCallback(AddressOf OnDataReceived), m_socClient)
+                    m_socClient.BeginReceive(receivebuffer, 0, 512, SocketFlags.None, New AsyncCallback(AddressOf OnDataReceived), m_socClient)
                 Catch ex As Exception
                     closeconnections()
                 End Try
