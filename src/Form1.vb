@@ -10,7 +10,6 @@ Public Class Form1
     End Sub
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
-        Dim fd As OpenFileDialog = New OpenFileDialog
         Dim fbd As FolderBrowserDialog = New FolderBrowserDialog
         If fbd.ShowDialog() <> DialogResult.OK Then Exit Sub
         TextBox2.Text = fbd.SelectedPath
@@ -21,7 +20,7 @@ Public Class Form1
         Dim cmdDB As SQLite.SQLiteCommand
         Dim myreader As SQLite.SQLiteDataReader
         Dim aantal, recno As Integer
-        Dim modes, jaar, dag, locn, tijd As String
+        Dim modes, jaar, locn, tijd As String
         Dim callsign As String
         Dim i, logfile As String
 
@@ -129,7 +128,7 @@ Public Class Form1
         MsgBox("Mail your log files to logs@mail.example." _
               & vbNewLine & "Check the size of the files, " _
               & "maybe you have to zip them", MsgBoxStyle.Exclamation)
-1:      Exit Sub
+        Exit Sub
 
 afsluiten:
         Exit Sub
